@@ -7,6 +7,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class upgrades_reencrypt7580_zipwindow_aspx
         Inherits Global.upgrades_reencrypt7580_zipwindow
+        Implements System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
         ''' Shared across all instances, so the dependency list is built once per application
@@ -419,9 +420,6 @@ Namespace ASP
             MyBase.FrameworkInitialize()
             BuildControlTree(Me)
             AddWrappedFileDependencies(fileDependencies)
-            ' Request validation is off for this page, so a password containing characters such as
-            ' "<" is posted through rather than rejected.
-            ValidateRequestMode = System.Web.UI.ValidateRequestMode.Disabled
         End Sub
 
         <DebuggerNonUserCode()>

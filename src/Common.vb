@@ -1,5 +1,3 @@
-Imports System.Configuration
-
 Namespace Passwordstate
 
     Public Class Common
@@ -8,7 +6,7 @@ Namespace Passwordstate
         ''' The site's CSS styling, from the CSSStyling setting, as a style element for a page's head.
         ''' </summary>
         Public Shared Function ReturnCSSStyling() As String
-            Return "<style type=""text/css"">" & ConfigurationManager.AppSettings("CSSStyling") & "</style>"
+            Return "<style type=""text/css"">" & System.Configuration.ConfigurationManager.AppSettings("CSSStyling") & "</style>"
         End Function
 
     End Class

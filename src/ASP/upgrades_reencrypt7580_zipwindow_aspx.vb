@@ -142,9 +142,8 @@ Namespace ASP
             Dim codeBlock As New Telerik.Web.UI.RadCodeBlock()
             RadCodeBlock1 = codeBlock
             codeBlock.ID = "RadCodeBlock1"
-            Dim script As LiteralControl = BuildClientScript()
             Dim parser As IParserAccessor = codeBlock
-            parser.AddParsedSubObject(script)
+            parser.AddParsedSubObject(BuildClientScript())
             Return codeBlock
         End Function
 

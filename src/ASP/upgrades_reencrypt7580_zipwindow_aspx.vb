@@ -74,10 +74,10 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function BuildLitHead() As Literal
-            Dim literalControl As New Literal()
-            litHead = literalControl
-            literalControl.ID = "litHead"
-            Return literalControl
+            Dim headLiteral As New Literal()
+            litHead = headLiteral
+            headLiteral.ID = "litHead"
+            Return headLiteral
         End Function
 
         <DebuggerNonUserCode()>
